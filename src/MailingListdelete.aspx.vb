@@ -1,0 +1,5 @@
+Namespace ASP
+Partial Class MailingListdelete
+    Inherits Global.MailingListdelete
+End Class
+End Namespace
