@@ -1,5 +1,35 @@
 Imports System.Web.UI
 
+' The code-behind of the ClientContact delete page
+Public Class ClientContactdelete
+    Inherits AspNetMaker9_Travel_System_Centralized
+
+    Public ClientContact As New cClientContact()
+    Public ClientContact_delete As cDeletePage
+
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        ClientContact_delete = NewDeletePage(ClientContact, "ClientContact_delete")
+    End Sub
+
+    Public Class cClientContact
+        Inherits cTable
+        Public ReadOnly ClientContactID As cField = NewField("ClientContactID")
+        Public ReadOnly CompanyID As cField = NewField("CompanyID")
+        Public ReadOnly RegisteredFromApplicationID As cField = NewField("RegisteredFromApplicationID")
+        Public ReadOnly ClientID As cField = NewField("ClientID")
+        Public ReadOnly ClientContactTypeID As cField = NewField("ClientContactTypeID")
+        Public ReadOnly Contact As cField = NewField("Contact")
+        Public ReadOnly IsActive As cField = NewField("IsActive")
+        Public ReadOnly Sort As cField = NewField("Sort")
+        Public ReadOnly CreateDate As cField = NewField("CreateDate")
+
+        Public Sub New()
+            MyBase.New("ClientContact", "ClientContactID")
+        End Sub
+    End Class
+End Class
+
 Namespace ASP
 Public Class ClientContactdelete
     Inherits Global.ClientContactdelete

@@ -1,6 +1,202 @@
 Imports System.Web
 Imports System.Web.UI
 
+' The code-behind of the CompanyBranch list page
+Public Class CompanyBranchlist
+    Inherits AspNetMaker9_Travel_System_Centralized
+
+    Public CompanyBranch As New cCompanyBranch()
+    Public CompanyBranchDictionary As New cTable("CompanyBranchDictionary") With {.DetailAdd = True}
+    Public CompanyBranchContactDictionary As New cTable("CompanyBranchContactDictionary") With {.DetailAdd = True}
+    Public CompanyBranch_list As cCompanyBranch_list
+
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        CompanyBranch_list = New cCompanyBranch_list(Me, CompanyBranch)
+        CompanyBranch_list.Page_Main()
+    End Sub
+
+    Public Class cCompanyBranch
+        Inherits cTable
+        Public ReadOnly CompanyBranchID As cField = NewField("CompanyBranchID")
+        Public ReadOnly CompanyID As cField = NewField("CompanyID")
+        Public ReadOnly CountryID As cField = NewField("CountryID")
+        Public ReadOnly CityID As cField = NewField("CityID")
+        Public ReadOnly Name_Unused As cField = NewField("Name_Unused")
+        Public ReadOnly Show As cField = NewField("Show")
+        Public ReadOnly Sort As cField = NewField("Sort")
+        Public Export As String = ""
+        Public ReadOnly ExportAll As Boolean = True
+        Public ReadOnly CurrentAction As String = ""
+        Public RecordsPerPage As Integer
+        Public ReadOnly AllowAddDeleteRow As Boolean = True
+        Public ReadOnly GridAddRowCount As Integer
+        Public ReadOnly HighlightName As String = "CompanyBranch_Highlight"
+        Public ReadOnly AddUrl As String = "CompanyBranchadd.aspx"
+
+        Public Sub New()
+            MyBase.New("CompanyBranch", "CompanyBranchID")
+        End Sub
+
+        ' The column header's link: it sorts by the field, and the other way when sorted by it already
+        Public Function SortUrl(fld As cField) As String
+            Return If(Export = "", "CompanyBranchlist.aspx?order=" & fld.FldName, "")
+        End Function
+    End Class
+
+    ' Options written in a line (export) or in cells on the left of each row (view, edit, delete)
+    Public Class cListOptions
+        Public ReadOnly Items As New List(Of String)()
+
+        Public Sub Render(part As String, Optional pos As String = "")
+            If pos = "right" Then Return
+            For Each body As String In Items
+                If pos = "" Then
+                    HttpContext.Current.Response.Write(body & "&nbsp;&nbsp;")
+                ElseIf part = "header" Then
+                    HttpContext.Current.Response.Write("<td>&nbsp;</td>")
+                Else
+                    HttpContext.Current.Response.Write("<td style=""white-space: nowrap;"">" & body & "</td>")
+                End If
+            Next
+        End Sub
+    End Class
+
+    ' The list: search, sort, page and page size, kept in the session; the printer-friendly export
+    Public Class cCompanyBranch_list
+        Inherits cPage
+        Private ReadOnly CompanyBranch As cCompanyBranch
+        Private ReadOnly SearchFields As cField()
+        Public StartRec, DisplayRecs, StopRec, RowCnt, KeyCount As Integer
+        Public Pager As cPrevNextPager
+        Public SearchWhere As String = ""
+        Public ReadOnly PageUrl As String = "CompanyBranchlist.aspx?"
+        Public ReadOnly AddUrl As String = "CompanyBranchadd.aspx"
+        Public ReadOnly ListOptions As New cListOptions(), ExportOptions As New cListOptions()
+        Private StartReset As Boolean
+
+        Public Sub New(page As AspNetMaker9_Travel_System_Centralized, table As cCompanyBranch)
+            MyBase.New(page, table, "CompanyBranch_list")
+            CompanyBranch = table
+            SearchFields = {table.CompanyID, table.CountryID, table.CityID}
+        End Sub
+
+        Public ReadOnly Property RowIndex As Integer
+            Get
+                Return RowCnt
+            End Get
+        End Property
+
+        ' The list's state in the session
+        Private Property State(name As String) As String
+            Get
+                Return Convert.ToString(ParentPage.Session("CompanyBranch_" & name))
+            End Get
+            Set(value As String)
+                ParentPage.Session("CompanyBranch_" & name) = value
+            End Set
+        End Property
+
+        Public Sub Page_Main()
+            Dim query As Specialized.NameValueCollection = ParentPage.Request.QueryString
+            CompanyBranch.Export = Convert.ToString(query("export"))
+            If query("cmd") = "reset" OrElse query("cmd") = "search" Then
+                For Each fld As cField In SearchFields
+                    State("x_" & fld.FldName) = query("x_" & fld.FldName)
+                Next
+                If query("cmd") = "reset" Then State("SortField") = ""
+                StartReset = True
+            End If
+            Dim recPerPage As Integer = If(query("RecPerPage") = "ALL", -1, ew_ConvertToInt(query("RecPerPage")))
+            If recPerPage <> 0 AndAlso recPerPage <> ew_ConvertToInt(State("RecPerPage")) Then
+                State("RecPerPage") = recPerPage
+                StartReset = True
+            End If
+            CompanyBranch.RecordsPerPage = If(State("RecPerPage") = "", 20, ew_ConvertToInt(State("RecPerPage")))
+            DisplayRecs = CompanyBranch.RecordsPerPage
+            If StartReset Then State("start") = "1"
+            If query("order") <> "" Then
+                State("SortType") = If(State("SortField") = query("order") AndAlso State("SortType") = "ASC", "DESC", "ASC")
+                State("SortField") = query("order")
+            End If
+            For Each fld As cField In CompanyBranch.Fields
+                If fld.FldName = State("SortField") Then
+                    fld.Sort = State("SortType")
+                    OrderBy = " ORDER BY [" & fld.FldName & "] " & fld.Sort
+                End If
+            Next
+            Dim parts As New List(Of String)()
+            For Each fld As cField In SearchFields
+                If State("x_" & fld.FldName) <> "" Then
+                    parts.Add("[" & fld.FldName & "] = ?")
+                    FilterValues.Add(State("x_" & fld.FldName))
+                End If
+            Next
+            SearchWhere = String.Join(" AND ", parts)
+            Filter = SearchWhere
+            If CompanyBranch.Export = "" Then ExportOptions.Items.Add("<a href=""" & PageUrl & "export=print"">" & Language.Phrase("PrinterFriendly") & "</a>")
+        End Sub
+
+        ' The start record from the pager's start=N or page number, else the one kept
+        Public Sub SetUpStartRec()
+            Dim query As Specialized.NameValueCollection = ParentPage.Request.QueryString
+            Dim size As Integer = Math.Max(DisplayRecs, 1)
+            If ew_ConvertToInt(query("pageno")) > 0 AndAlso Not StartReset Then
+                StartRec = (ew_ConvertToInt(query("pageno")) - 1) * size + 1
+            ElseIf ew_ConvertToInt(query("start")) > 0 Then
+                StartRec = ew_ConvertToInt(query("start"))
+            Else
+                StartRec = Math.Max(ew_ConvertToInt(State("start")), 1)
+            End If
+            If StartRec > TotalRecs Then StartRec = (Math.Max(TotalRecs - 1, 0) \ size) * size + 1
+            StartRec = ((StartRec - 1) \ size) * size + 1
+            State("start") = StartRec
+        End Sub
+
+        Public Sub LoadAdvancedSearch()
+            For Each fld As cField In SearchFields
+                fld.AdvancedSearch.SearchValue = State("x_" & fld.FldName)
+            Next
+        End Sub
+
+        Public Sub RenderListOptions()
+            ListOptions.Items.Clear()
+            If CompanyBranch.Export <> "" Then Return
+            For Each action As String In {"View", "Edit", "Delete"}
+                ListOptions.Items.Add("<a class=""ewRowLink"" href=""CompanyBranch" & action.ToLower() & ".aspx?CompanyBranchID=" & ew_HtmlEncode(CompanyBranch.CompanyBranchID.CurrentValue) & """>" & Language.Phrase(action & "Link") & "</a>")
+            Next
+        End Sub
+
+        ' View rows show the names of the company, country and city, the searched ones highlighted;
+        ' the search row offers them as options, the cities of the chosen country only
+        Public Overrides Sub RenderRow()
+            MyBase.RenderRow()
+            With CompanyBranch
+                If .RowType = EW_ROWTYPE_VIEW Then
+                    .CssClass = If(RowCnt Mod 2 = 0, "ewTableAltRow", "ewTableRow")
+                    For Each fld As cField In SearchFields
+                        fld.ViewValue = ew_HtmlEncode(ParentPage.ew_Command("SELECT [Name_Unused] FROM [dbo].[" & fld.FldName.Replace("ID", "") & "] WHERE [" & fld.FldName & "] = ?", fld.CurrentValue).ExecuteScalar())
+                        If State("x_" & fld.FldName) <> "" Then fld.ViewValue = "<span class=""" & .HighlightName & """>" & Convert.ToString(fld.ViewValue) & "</span>"
+                    Next
+                ElseIf .RowType = EW_ROWTYPE_SEARCH Then
+                    .CompanyID.EditValue = Options("SELECT [CompanyID], [Name_Unused] FROM [dbo].[Company] ORDER BY [Name_Unused] Asc")
+                    .CountryID.EditValue = Options("SELECT [CountryID], [Name_Unused] FROM [dbo].[Country] WHERE ([IsActiveWebsite] = 1) ORDER BY [Name_Unused] Asc")
+                    .CityID.EditValue = Options("SELECT [CityID], [Name_Unused] FROM [dbo].[City] WHERE [CountryID] IN (?) ORDER BY [Name_Unused] Asc", State("x_CountryID"))
+                End If
+            End With
+        End Sub
+
+        ' A first empty option (any), then the lookup's rows
+        Private Function Options(sql As String, ParamArray values() As Object) As ArrayList
+            Dim list As New ArrayList() From {New Object() {"", Language.Phrase("PleaseSelect")}}
+            For Each row As Object() In ParentPage.ew_Rows(sql, values)
+                list.Add(New Object() {row(0), ew_HtmlEncode(row(1))})
+            Next
+            Return list
+        End Function
+    End Class
+End Class
+
 Namespace ASP
 
     <System.Runtime.CompilerServices.CompilerGlobalScope()>

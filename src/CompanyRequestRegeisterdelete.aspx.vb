@@ -1,6 +1,32 @@
 Imports System.Web
 Imports System.Web.UI
 
+' The code-behind of the CompanyRequestRegeister delete page
+Public Class CompanyRequestRegeisterdelete
+    Inherits AspNetMaker9_Travel_System_Centralized
+
+    Public CompanyRequestRegeister As New cCompanyRequestRegeister()
+    Public CompanyRequestRegeister_delete As cDeletePage
+
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        CompanyRequestRegeister_delete = NewDeletePage(CompanyRequestRegeister, "CompanyRequestRegeister_delete")
+    End Sub
+
+    Public Class cCompanyRequestRegeister
+        Inherits cTable
+        Public ReadOnly CompanyRequestRegeisterID As cField = NewField("CompanyRequestRegeisterID")
+        Public ReadOnly CompanyName As cField = NewField("CompanyName")
+        Public ReadOnly CompanyPhone As cField = NewField("CompanyPhone")
+        Public ReadOnly IsConfirmed As cField = NewField("IsConfirmed")
+        Public ReadOnly RegisterDate As cField = NewField("RegisterDate")
+
+        Public Sub New()
+            MyBase.New("CompanyRequestRegeister", "CompanyRequestRegeisterID")
+        End Sub
+    End Class
+End Class
+
 Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class CompanyRequestRegeisterdelete

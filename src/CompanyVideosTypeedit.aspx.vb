@@ -3,6 +3,85 @@ Imports System.Web.UI.WebControls
 Imports System.Drawing
 Imports AspNetMaker9_Travel_System_Centralized
 
+' The code-behind of the CompanyVideosType edit page
+Public Class CompanyVideosTypeedit
+    Inherits AspNetMaker9_Travel_System_Centralized
+
+    Public CompanyVideosType As New cCompanyVideosType()
+    Public CompanyVideosType_edit As cCompanyVideosType_edit
+
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        MyBase.OnLoad(e)
+        CompanyVideosType_edit = New cCompanyVideosType_edit(Me, CompanyVideosType)
+        CompanyVideosType_edit.Page_Main()
+    End Sub
+
+    Public Class cCompanyVideosType
+        Inherits cTable
+        Public ReadOnly TypeID As cField = NewField("TypeID")
+        Public ReadOnly TypeName As cField = NewField("TypeName")
+        Public ReadOnly Sort As cField = NewField("Sort")
+        Public ReadOnly Show As cField = NewField("Show")
+
+        Public Sub New()
+            MyBase.New("CompanyVideosType", "TypeID")
+            Sort.FldErrMsg = Language.Phrase("IncorrectInteger")
+        End Sub
+    End Class
+
+    ' Shows the record of TypeID in the form; the form's post (a_edit=U) saves it when valid
+    Public Class cCompanyVideosType_edit
+        Inherits cPage
+        Private ReadOnly CompanyVideosType As cCompanyVideosType
+
+        Public Sub New(page As AspNetMaker9_Travel_System_Centralized, table As cCompanyVideosType)
+            MyBase.New(page, table, "CompanyVideosType_edit")
+            CompanyVideosType = table
+        End Sub
+
+        Public Sub Page_Main()
+            Dim form As Specialized.NameValueCollection = ParentPage.Request.Form
+            Dim posted As Boolean = form("a_edit") = "U"
+            SetKeyFilter({If(posted, form("x_TypeID"), ParentPage.Request.QueryString("TypeID"))})
+            Recordset = LoadRecordset()
+            If Recordset.Read() Then LoadRowValues(Recordset)
+            Recordset.Close()
+            If TotalRecs = 0 Then
+                Message("Failure") = Language.Phrase("NoRecord")
+                Page_Terminate(Table.ReturnUrl)
+            End If
+            With CompanyVideosType
+                If posted Then
+                    .TypeName.CurrentValue = form("x_TypeName")
+                    .Sort.CurrentValue = form("x_Sort")
+                    .Show.CurrentValue = If(form("x_Show"), "0")
+                    Message("Failure") = ValidateForm()
+                    If Message("Failure") = "" Then
+                        ParentPage.ew_Command("UPDATE [dbo].[CompanyVideosType] SET [TypeName] = ?, [Sort] = ?, [Show] = ? WHERE [TypeID] = ?", .TypeName.CurrentValue, .Sort.CurrentValue, .Show.CurrentValue, .TypeID.CurrentValue).ExecuteNonQuery()
+                        Message("Success") = Language.Phrase("UpdateSuccess")
+                        Page_Terminate(Table.ReturnUrl)
+                    End If
+                End If
+                .RowType = EW_ROWTYPE_EDIT
+                .TypeName.EditValue = ew_HtmlEncode(.TypeName.CurrentValue)
+                .Sort.EditValue = ew_HtmlEncode(.Sort.CurrentValue)
+            End With
+        End Sub
+
+        ' The checks of the page's ValidateForm script: TypeName and Sort required, Sort an integer
+        Private Function ValidateForm() As String
+            Dim errors As New List(Of String)()
+            With CompanyVideosType
+                For Each fld As cField In {.TypeName, .Sort}
+                    If ew_Empty(fld.CurrentValue) Then errors.Add(Language.Phrase("EnterRequiredField") & " - " & ew_HtmlEncode(fld.FldCaption))
+                Next
+                If ew_NotEmpty(.Sort.CurrentValue) AndAlso Not Integer.TryParse(.Sort.CurrentValue, Nothing) Then errors.Add(.Sort.FldErrMsg)
+            End With
+            Return String.Join("<br />", errors)
+        End Function
+    End Class
+End Class
+
 Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope>
 Public Class CompanyVideosTypeedit
