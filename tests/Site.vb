@@ -46,6 +46,11 @@ Public Module Site
         End Using
     End Function
 
+    ' The values of the inputs named name in a page, in order.
+    Public Function FieldValues(body As String, name As String) As String()
+        Return Text.RegularExpressions.Regex.Matches(body, "name=""" & name & """[^>]*? value=""([^""]*)""").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToArray()
+    End Function
+
     ' A text unique to this test run, for values the test looks for in a page.
     Public Function Unique(prefix As String) As String
         Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
