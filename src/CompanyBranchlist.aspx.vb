@@ -107,12 +107,13 @@ Public Class CompanyBranchlist
                 If query("cmd") = "reset" Then State("SortField") = ""
                 StartReset = True
             End If
+            CompanyBranch.RecordsPerPage = If(State("RecPerPage") = "", 20, ew_ConvertToInt(State("RecPerPage")))
             Dim recPerPage As Integer = If(query("RecPerPage") = "ALL", -1, ew_ConvertToInt(query("RecPerPage")))
-            If recPerPage <> 0 AndAlso recPerPage <> ew_ConvertToInt(State("RecPerPage")) Then
+            If recPerPage <> 0 AndAlso recPerPage <> CompanyBranch.RecordsPerPage Then
+                CompanyBranch.RecordsPerPage = recPerPage
                 State("RecPerPage") = recPerPage
                 StartReset = True
             End If
-            CompanyBranch.RecordsPerPage = If(State("RecPerPage") = "", 20, ew_ConvertToInt(State("RecPerPage")))
             DisplayRecs = CompanyBranch.RecordsPerPage
             If StartReset Then State("start") = "1"
             If query("order") <> "" Then
