@@ -73,9 +73,9 @@ Public Class CompanyVideosTypeedit
             Dim errors As New List(Of String)()
             With CompanyVideosType
                 For Each fld As cField In {.TypeName, .Sort}
-                    If ew_Empty(fld.CurrentValue) Then errors.Add(Language.Phrase("EnterRequiredField") & " - " & ew_HtmlEncode(fld.FldCaption))
+                    If Convert.ToString(fld.CurrentValue).Trim() = "" Then errors.Add(Language.Phrase("EnterRequiredField") & " - " & ew_HtmlEncode(fld.FldCaption))
                 Next
-                If ew_NotEmpty(.Sort.CurrentValue) AndAlso Not Integer.TryParse(.Sort.CurrentValue, Nothing) Then errors.Add(.Sort.FldErrMsg)
+                If ew_NotEmpty(.Sort.CurrentValue) AndAlso Not Integer.TryParse(.Sort.CurrentValue, Globalization.NumberStyles.AllowLeadingSign, Nothing, Nothing) Then errors.Add(.Sort.FldErrMsg)
             End With
             Return String.Join("<br />", errors)
         End Function

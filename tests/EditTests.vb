@@ -22,7 +22,7 @@ Public Class EditTests
     <Fact>
     Public Sub InvalidPostsAreRefused()
         Dim id = NewType()
-        For Each c In {({"", "2", "Please enter required field - TypeName"}), ({"New", "", "Please enter required field - Sort"}), ({"New", "2x", "Incorrect integer value"})}
+        For Each c In {({" ", "2", "Please enter required field - TypeName"}), ({"New", "", "Please enter required field - Sort"}), ({"New", " 2", "Incorrect integer value"})}
             Dim b As New Browser()
             Dim body = b.Post("CompanyVideosTypeedit.aspx", "a_edit", "U", "x_TypeID", id, "x_TypeName", c(0), "x_Sort", c(1), "x_Show", "1")
             Assert.Equal(200, b.Status)
