@@ -33,6 +33,22 @@ Public Class DeleteTests
     End Sub
 
     <Fact>
+    Public Sub FailedDeleteShowsTheRecordsWithTheMessage()
+        Dim name = Unique("kept")
+        Dim id = Insert("INSERT INTO CompanyRequestRegeister (CompanyName) VALUES (?)", name)
+        Exec("CREATE TRIGGER NoDelete BEFORE DELETE ON CompanyRequestRegeister FOR EACH ROW SIGNAL SQLSTATE '45000' SET MESSAGE_TEXT = 'delete refused'")
+        Try
+            Dim b As New Browser()
+            Dim body = b.Post("CompanyRequestRegeisterdelete.aspx", "a_delete", "D", "key_m", id)
+            Assert.Equal(200, b.Status)
+            Assert.Contains("delete refused", body)
+            Assert.Contains(name, body)
+        Finally
+            Exec("DROP TRIGGER NoDelete")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MailingListEmailLinksToMailto()
         Dim email = Unique("m") & "@example.com"
         Dim id = Insert("INSERT INTO MailingList (Name, Email) VALUES ('n', ?)", email)

@@ -28,6 +28,7 @@ Public Class ListTests
         Assert.Equal({21, 22, 23, 24, 25}, Shown(body))
         Assert.Contains("Records&nbsp;21&nbsp;to&nbsp;25&nbsp;of&nbsp;25", body)
         Assert.Equal({21, 22, 23, 24, 25}, Shown(b.Get("CompanyBranchlist.aspx")))
+        Assert.Equal({21, 22, 23, 24, 25}, Shown(b.Get("CompanyBranchlist.aspx?start=999")))
         body = b.Get("CompanyBranchlist.aspx?RecPerPage=ALL")
         Assert.Equal(Enumerable.Range(1, 25), Shown(body))
         Assert.Contains("<option value=""ALL"" selected=""selected"">", body)
