@@ -71,7 +71,6 @@ Public Class CompanyBranchlist
         Public Pager As cPrevNextPager
         Public SearchWhere As String = ""
         Public ReadOnly PageUrl As String = "CompanyBranchlist.aspx?"
-        Public ReadOnly AddUrl As String = "CompanyBranchadd.aspx"
         Public ReadOnly ListOptions As New cListOptions(), ExportOptions As New cListOptions()
         Private StartReset As Boolean
 
@@ -80,6 +79,12 @@ Public Class CompanyBranchlist
             CompanyBranch = table
             SearchFields = {table.CompanyID, table.CountryID, table.CityID}
         End Sub
+
+        Public ReadOnly Property AddUrl As String
+            Get
+                Return CompanyBranch.AddUrl
+            End Get
+        End Property
 
         Public ReadOnly Property RowIndex As Integer
             Get
