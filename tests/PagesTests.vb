@@ -45,4 +45,13 @@ Public Class PagesTests
             Assert.Contains(s, body)
         Next
     End Sub
+
+    <Fact>
+    Public Sub HostServesNeitherTheCompiledSiteNorTheBuildFiles()
+        Dim b As New Browser()
+        For Each path In {"../bin/App.dll", "obj/Debug/App.dll"}
+            b.Get(path)
+            Assert.Equal(404, b.Status)
+        Next
+    End Sub
 End Class
