@@ -139,7 +139,7 @@ Public Class CompanyVideosTypeedit
         __w.Write(Language.Phrase("Edit"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeTABLE"))
-        __w.Write(CType(CompanyVideosType, AspNetMaker9_Travel_System_Centralized.cTable).TableCaption)
+        __w.Write(CompanyVideosType.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(CompanyVideosType.ReturnUrl)
         __w.Write(""">")
@@ -153,7 +153,7 @@ Public Class CompanyVideosTypeedit
         ' "elm &&".
         If CompanyVideosType.TypeName.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_TypeName""")
-            __w.Write(CType(CompanyVideosType, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CompanyVideosType.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CompanyVideosType.TypeName.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -169,7 +169,7 @@ Public Class CompanyVideosTypeedit
         End If
         If CompanyVideosType.Sort.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Sort""")
-            __w.Write(CType(CompanyVideosType, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CompanyVideosType.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CompanyVideosType.Sort.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -185,7 +185,7 @@ Public Class CompanyVideosTypeedit
         End If
         If CompanyVideosType.Show.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Show""")
-            __w.Write(CType(CompanyVideosType, AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CompanyVideosType.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CompanyVideosType.Show.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
