@@ -136,7 +136,7 @@ Public Class ClientContactdelete
 
             ' Set row properties
             ClientContact.ResetAttrs()
-            ClientContact.RowType = 1 ' View
+            ClientContact.RowType = EW_ROWTYPE_VIEW
 
             ' Get the field contents
             ClientContact_delete.LoadRowValues(ClientContact_delete.Recordset)

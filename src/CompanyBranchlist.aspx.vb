@@ -259,7 +259,7 @@ Namespace ASP
                     __w.Write(Language.Phrase("Search"))
                     Me.WriteUTF8ResourceString(__w, 11366, 288, True)
                     If gsSearchError = "" Then CompanyBranch_list.LoadAdvancedSearch()
-                    CompanyBranch.RowType = 4
+                    CompanyBranch.RowType = EW_ROWTYPE_SEARCH
                     CompanyBranch.ResetAttrs()
                     CompanyBranch_list.RenderRow()
                     __w.Write(vbCrLf & "<div id=""xsr_1"" class=""ewCssTableRow"">" & vbCrLf & vbTab & "<span id=""xsc_CompanyID"" class=""ewCssTableCell"">" & vbCrLf & vbTab & vbTab & "<span class=""ewSearchCaption"">")
@@ -703,7 +703,7 @@ Namespace ASP
                         If CompanyBranch.CurrentAction <> "gridadd" Then
                             CompanyBranch_list.LoadRowValues(CompanyBranch_list.Recordset)
                         End If
-                        CompanyBranch.RowType = 1
+                        CompanyBranch.RowType = EW_ROWTYPE_VIEW
                         ew_SetAttr(CompanyBranch.RowAttrs, New String(,) {{"onmouseover", "ew_MouseOver(event, this);"}, {"onmouseout", "ew_MouseOut(event, this);"}, {"onclick", "ew_Click(event, this);"}})
                         CompanyBranch_list.RenderRow()
                         CompanyBranch_list.RenderListOptions()

@@ -54,7 +54,7 @@ MailingList_delete.RecCnt = 0
 While MailingList_delete.Recordset.Read()
     MailingList_delete.RecCnt += 1
 	MailingList.ResetAttrs()
-	MailingList.RowType = 1 ' View
+	MailingList.RowType = EW_ROWTYPE_VIEW
 
 	' Get the field contents
 	MailingList_delete.LoadRowValues(MailingList_delete.Recordset)

@@ -122,7 +122,7 @@ Partial Class MailingListdelete
         While MailingList_delete.Recordset.Read()
             MailingList_delete.RecCnt += 1
             MailingList.ResetAttrs()
-            MailingList.RowType = 1 ' View
+            MailingList.RowType = EW_ROWTYPE_VIEW
 
             ' Get the field contents
             MailingList_delete.LoadRowValues(MailingList_delete.Recordset)
