@@ -1,4 +1,4 @@
-' Issue 3: the delete pages show the records chosen, delete them on the post of their form and go back
+' The delete pages show the records chosen, delete them on the post of their form and go back
 ' to their list.
 Public Class DeleteTests
     <Theory>

@@ -1,4 +1,4 @@
-' Issue 4: the video type edit page saves a valid post and refuses an invalid one.
+' The video type edit page saves a valid post and refuses an invalid one.
 Public Class EditTests
     Private Function NewType() As Integer
         Return Insert("INSERT INTO CompanyVideosType (TypeName, Sort, [Show]) VALUES ('Old', 1, 1)")

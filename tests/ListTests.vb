@@ -1,4 +1,4 @@
-' Issue 5: the company branch list pages, sorts, searches and exports, keeping its state in the session.
+' The company branch list pages, sorts, searches and exports, keeping its state in the session.
 Public Class ListTests
     Private ReadOnly Names As New List(Of String)()
     Private ReadOnly CountryA, CountryB As Integer

@@ -1,4 +1,4 @@
-' Issue 6: the lookup endpoint answers the cities of the chosen country.
+' The lookup endpoint answers the cities of the chosen country.
 Public Class LookupTests
     <Fact>
     Public Sub CityLookupAnswersTheCountrysCitiesOnly()

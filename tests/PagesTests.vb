@@ -1,4 +1,4 @@
-' Issue 2: each page's GET shows the rows put in.
+' Each page's GET shows the rows put in.
 Public Class PagesTests
     <Fact>
     Public Sub ClientContactDeleteShowsRecord()
